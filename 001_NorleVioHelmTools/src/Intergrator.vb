@@ -36,6 +36,8 @@ Public MustInherit Class Intergrator
 		End If
 		Dim Path As String
         Dim tLoc As String
+		' Theme locations come without a trailing backslash, which ends the theme folder's name.
+		CPPath = EnsureSlash(CPPath)
 		Dim ApplicationID As Integer = InStr(CPPath, "interfaces\")
 		If ApplicationID > 0 Then
 			' 11 is the length of "interfaces\". The folder name after it becomes a prefix of the

@@ -23,7 +23,7 @@ Public Class InstallLocation
             Dim SoftKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE")
             Dim PWKey As Microsoft.Win32.RegistryKey = SoftKey.OpenSubKey("NorleVio")
             OldInstall = PWKey.OpenSubKey("Helm Extensions")
-            TextBox1.Text = OldInstall.GetValue("SetupLocation")
+            TextBox1.Text = OldInstall.GetValue("Location")
         Catch ex As Exception
             TextBox1.Text = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\NorleVio\Helm Extensions\"
         End Try
