@@ -57,6 +57,13 @@ Friend Module Dialogs
         Return Wizard
     End Function
 
+    ''' <summary>Shows in Main the page that NewPage makes, given the page shown now.</summary>
+    Function Show(Of T As Form)(ByVal Wizard As Main, ByVal NewPage As Func(Of Form, T)) As T
+        Dim Shown = NewPage(Page(Wizard))
+        Wizard.ChangePage(Shown)
+        Return Shown
+    End Function
+
     Function Page(ByVal Wizard As Main) As Form
         Return Wizard.Controls.OfType(Of Form).Single()
     End Function

@@ -62,8 +62,7 @@ Public Class WizardTests
     Public Sub InstallLocation_FindsThemesAndStoresBothFolders()
         Dim Helm = NewHelm()
         Using Wizard = ShowMain()
-            Dim Location As New InstallLocation(Page(Wizard))
-            Wizard.ChangePage(Location)
+            Dim Location = Show(Wizard, Function(Last) New InstallLocation(Last))
             Location.TextBox2.Text = Helm
             Assert.Equal("Select / View Locations (2)", Location.Button3.Text)
             Assert.Equal({"blue", "default"}, InstallData.Locs.Select(Function(l) Path.GetFileName(l)).OrderBy(Function(l) l))
@@ -82,8 +81,7 @@ Public Class WizardTests
     <Fact>
     Public Sub Themes_RefusesOutsideFoldersAndReplacesTheLocations()
         Dim Wizard = ShowMain()
-        Dim Location As New InstallLocation(Page(Wizard))
-        Wizard.ChangePage(Location)
+        Dim Location = Show(Wizard, Function(Last) New InstallLocation(Last))
         Location.TextBox2.Text = NewHelm()
         Dim Kept = InstallData.Locs(1)
         Dim Said = Answering(AddressOf Location.Button3.PerformClick,
@@ -108,8 +106,7 @@ Public Class WizardTests
     <Fact>
     Public Sub Connection_SwitchesLoginAndStaysWhenTheTestFails()
         Using Wizard = ShowMain()
-            Dim Database As New Connection(Page(Wizard))
-            Wizard.ChangePage(Database)
+            Dim Database = Show(Wizard, Function(Last) New Connection(Last))
             Database.RadioButton2.Checked = True
             Assert.True(Database.TextBox2.Enabled AndAlso Database.TextBox3.Enabled)
             Database.RadioButton1.Checked = True
@@ -127,9 +124,7 @@ Public Class WizardTests
     Public Sub WindowsAccount_StoresTheAccountAndShowsFeatures()
         Addon()
         Using Wizard = ShowMain()
-            Dim Database As New Connection(Page(Wizard))
-            Wizard.ChangePage(New WindowsAccount(Database))
-            Dim Account = CType(Page(Wizard), WindowsAccount)
+            Dim Account = Show(Wizard, Function(Last) New WindowsAccount(New Connection(Last)))
             Account.TextBox1.Text = "hexadmin"
             Account.TextBox2.Text = "s3cret"
             Go(Wizard.Button2)
@@ -137,8 +132,9 @@ Public Class WizardTests
             Assert.Equal("hexadmin", InstallData.GetData("AdminUsername"))
             Assert.Equal("s3cret", InstallData.GetData("AdminPassword"))
             Go(Wizard.Button1)
+            Assert.Same(Account, Page(Wizard))
             Go(Wizard.Button1)
-            Assert.Same(Database, Page(Wizard))
+            Assert.IsType(Of Connection)(Page(Wizard))
         End Using
     End Sub
 
@@ -146,8 +142,7 @@ Public Class WizardTests
     Public Sub ChooseFeatures_AddsAnUntickedDependencyOnlyOnYes()
         Addon()
         Using Wizard = ShowMain()
-            Dim Features As New ChooseFeatures(Page(Wizard))
-            Wizard.ChangePage(Features)
+            Dim Features = Show(Wizard, Function(Last) New ChooseFeatures(Last))
             Dim Items = Features.FeatureList.Items.Cast(Of Object).ToList()
             Assert.Equal({"Disk Space Analyser", "Extensions Menu", "Helm Extensions Core"}, Items.Select(Function(i) i.ToString()).OrderBy(Function(t) t))
             Assert.Equal(3, Features.FeatureList.CheckedItems.Count)
@@ -168,7 +163,7 @@ Public Class WizardTests
             InstallData.AddData(Settings(i), Settings(i + 1))
         Next
         Using Wizard = ShowMain()
-            Wizard.ChangePage(New Ready(Page(Wizard)))
+            Show(Wizard, Function(Last) New Ready(Last))
             Dim Run As RunSetupPage = Nothing
             Dim ButtonsWhileRunning As Boolean
             Dim Details As String = Nothing
