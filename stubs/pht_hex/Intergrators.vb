@@ -13,6 +13,9 @@ End Module
 Public Class HexCore
     Inherits SharedIntergrator
 
+    ' Install inserts it and Uninstall takes it out again.
+    Private Const Insertion As String = "<script src=""/hex/hex.js""></script>"
+
     Public Overrides ReadOnly Property ID() As String
         Get
             Return "hexcore"
@@ -33,18 +36,21 @@ Public Class HexCore
 
     Public Overrides Sub Install(ByVal CPPath As String)
         Output("  ... Core into " & CPPath & "default.asp")
-        SimpleIntergrate("default.asp", CPPath, "</head>", "<script src=""/hex/hex.js""></script>", False, True)
+        SimpleIntergrate("default.asp", CPPath, "</head>", Insertion, False, True)
     End Sub
 
     Public Overrides Sub Uninstall(ByVal CPPath As String)
         Output("  ... Core out of " & CPPath & "default.asp")
-        SimpleIntergrate("default.asp", CPPath, "</head>", "<script src=""/hex/hex.js""></script>", True, True)
+        SimpleIntergrate("default.asp", CPPath, "</head>", Insertion, True, True)
     End Sub
 End Class
 
 ''' <summary>Adds the extensions' menu to every theme's POP3 page.</summary>
 Public Class HexMenu
     Inherits MainIntergrator
+
+    ' Install inserts it and Uninstall takes it out again.
+    Private Const Insertion As String = "<!-- #include virtual=""/hex/menu.asp"" -->"
 
     Public Overrides ReadOnly Property ID() As String
         Get
@@ -66,18 +72,21 @@ Public Class HexMenu
 
     Public Overrides Sub Install(ByVal CPPath As String)
         Output("  ... Menu into " & CPPath)
-        SimpleIntergrate("POP3.asp", CPPath, "<body>", "<!-- #include virtual=""/hex/menu.asp"" -->", False)
+        SimpleIntergrate("POP3.asp", CPPath, "<body>", Insertion, False)
     End Sub
 
     Public Overrides Sub Uninstall(ByVal CPPath As String)
         Output("  ... Menu out of " & CPPath)
-        SimpleIntergrate("POP3.asp", CPPath, "<body>", "<!-- #include virtual=""/hex/menu.asp"" -->", True)
+        SimpleIntergrate("POP3.asp", CPPath, "<body>", Insertion, True)
     End Sub
 End Class
 
 ''' <summary>Shows each mailbox's disk space on the POP3 page; it needs the core script.</summary>
 Public Class HexDiskSpace
     Inherits MainIntergrator
+
+    ' Install inserts it and Uninstall takes it out again.
+    Private Const Insertion As String = "<span class=""hexdisk""></span>"
 
     Public Sub New()
         AddDep("hexcore")
@@ -103,11 +112,11 @@ Public Class HexDiskSpace
 
     Public Overrides Sub Install(ByVal CPPath As String)
         Output("  ... Disk space into " & CPPath)
-        SimpleIntergrate("POP3.asp", CPPath, "</table>", "<span class=""hexdisk""></span>", False, False, True)
+        SimpleIntergrate("POP3.asp", CPPath, "</table>", Insertion, False, False, True)
     End Sub
 
     Public Overrides Sub Uninstall(ByVal CPPath As String)
         Output("  ... Disk space out of " & CPPath)
-        SimpleIntergrate("POP3.asp", CPPath, "</table>", "<span class=""hexdisk""></span>", True, False, True)
+        SimpleIntergrate("POP3.asp", CPPath, "</table>", Insertion, True, False, True)
     End Sub
 End Class
