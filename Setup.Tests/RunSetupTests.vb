@@ -10,12 +10,13 @@ Public Class RunSetupTests
     Public Sub Registry_WritesTheFolderThatInstallLocationReadsBack()
         ' SOFTWARE is always there on Windows; Mono's registry starts empty.
         Registry.LocalMachine.CreateSubKey("SOFTWARE").Close()
+        Dim Folder = Addon()
         Try
             Assert.Contains("Create Registry Entries", RunStep("Registry").Items.Cast(Of String))
             Using Written = Registry.LocalMachine.OpenSubKey("SOFTWARE\NorleVio\Helm Extensions")
                 Assert.Equal("1.1.3", Written.GetValue("Version"))
             End Using
-            Assert.Equal(Addon(), New InstallLocation(Nothing).TextBox1.Text)
+            Assert.Equal(Folder, New InstallLocation(Nothing).TextBox1.Text)
         Finally
             Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\NorleVio")
         End Try
