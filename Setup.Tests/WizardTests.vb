@@ -82,8 +82,16 @@ Public Class WizardTests
     Public Sub Themes_RefusesOutsideFoldersAndReplacesTheLocations()
         Dim Wizard = ShowMain()
         Dim Location = Show(Wizard, Function(Last) New InstallLocation(Last))
-        Location.TextBox2.Text = NewHelm()
+        Dim Helm = NewHelm()
+        Location.TextBox2.Text = Helm
         Dim Kept = InstallData.Locs(1)
+        ' The browser here gives a chosen folder with forward slashes.
+        Dim Theme = New DirectoryInfo(Helm & "Control Panel\interfaces\empty").FullName
+        Dim Choose As Func(Of String, Action(Of Form)) =
+            Function(Folder) Sub(Browser)
+                                 CType(Browser.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Browser), FolderBrowserDialog).SelectedPath = Folder
+                                 Click(Browser, "OK")
+                             End Sub
         Dim Said = Answering(AddressOf Location.Button3.PerformClick,
             Sub(Dialog)
                 CType(Dialog, Themes).ListBox1.SelectedIndex = 0
@@ -92,13 +100,9 @@ Public Class WizardTests
                 Click(Dialog, "Add Location")
                 Click(Dialog, "Done")
             End Sub,
-            Sub(Browser)
-                CType(Browser.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Browser), FolderBrowserDialog).SelectedPath = Path.GetTempPath()
-                Click(Browser, "OK")
-            End Sub,
-            Press("OK"), Press("OK"))
+            Choose(Path.GetTempPath()), Press("OK"), Choose(Theme))
         Assert.Equal({"Themes", "Browse For Folder", "That path is not inside the helm control panel directory", "Browse For Folder"}, Said)
-        Assert.Equal({Kept, Location.HelmDir().ToLower & "Control Panel\interfaces\"}, InstallData.Locs)
+        Assert.Equal({Kept, Theme}, InstallData.Locs)
         Assert.Equal("Select / View Locations (2)", Location.Button3.Text)
         Wizard.Dispose()
     End Sub
@@ -146,11 +150,15 @@ Public Class WizardTests
             Dim Items = Features.FeatureList.Items.Cast(Of Object).ToList()
             Assert.Equal({"Disk Space Analyser", "Extensions Menu", "Helm Extensions Core"}, Items.Select(Function(i) i.ToString()).OrderBy(Function(t) t))
             Assert.Equal(3, Features.FeatureList.CheckedItems.Count)
-            Features.FeatureList.SetItemChecked(Items.FindIndex(Function(i) i.ToString() = "Helm Extensions Core"), False)
+            Dim Core = Items.FindIndex(Function(i) i.ToString() = "Helm Extensions Core")
+            Features.FeatureList.SetItemChecked(Core, False)
             Assert.EndsWith(vbCrLf & vbCrLf & "Helm Extensions Core" & vbCrLf, Go(Wizard.Button2, Press("No")).Single())
             Assert.Same(Features, Page(Wizard))
-            Go(Wizard.Button2, Press("Yes"))
+            ' Shown again, the page ticks every feature again under Mono.
+            Features.FeatureList.SetItemChecked(Core, False)
+            Assert.EndsWith(vbCrLf & vbCrLf & "Helm Extensions Core" & vbCrLf, Go(Wizard.Button2, Press("Yes")).Single())
             Assert.IsType(Of Ready)(Page(Wizard))
+            Assert.Empty(Answering(Sub() Assert.True(InstallData.Intergrators().CheckSelected())))
         End Using
     End Sub
 
