@@ -72,9 +72,7 @@ Public Class LibraryTests
         Dim Helm = NewHelm()
         Dim Features As New Intergrators(New FileInfo(Addon() & "pht_hex.dll"))
         Assert.Equal({"hexcore", "hexdiskspace", "hexmenu"}, Features.GetIntergrators().Cast(Of Intergrator).Select(Function(f) f.ID).OrderBy(Function(id) id))
-        For Each Feature As Intergrator In Features.GetIntergrators()
-            Features.SetSelected(Feature)
-        Next
+        Features.AddAll()
         Dim Themes = {Helm & "Control Panel\interfaces\blue", Helm & "Control Panel\interfaces\default"}
         Assert.True(Features.Install(Helm & "Control Panel\", Themes))
         Assert.True(Features.UnInstall(Helm & "Control Panel\", Themes))
