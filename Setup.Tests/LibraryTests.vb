@@ -82,5 +82,7 @@ Public Class LibraryTests
         Assert.Equal({"Installation Error Occured"},
                      Answering(Sub() Installed = Features.Install(Helm & "Control Panel\", {Helm & "Control Panel\interfaces\empty"}), Press("Exit")))
         Assert.False(Installed)
+        Features.ClearSelected()
+        Assert.Equal(3, Features.GetIntergrators().Count)
     End Sub
 End Class

@@ -160,13 +160,19 @@ Public Class WizardTests
             Assert.IsType(Of Ready)(Page(Wizard))
             Assert.Empty(Answering(Sub() Assert.True(InstallData.Intergrators().CheckSelected())))
         End Using
+        ' A feature that needs one that no loaded plug-in holds cannot be chosen.
+        Dim Orphan As New Intergrators(New FileInfo(GetType(NeedsMissingFeature).Assembly.Location))
+        Orphan.AddAll()
+        Dim Chosen As Boolean = True
+        Assert.Equal({"Needs Missing requires an item that is not installed: hexmissing"}, Answering(Sub() Chosen = Orphan.CheckSelected()))
+        Assert.False(Chosen)
     End Sub
 
     <Fact>
     Public Sub RunPage_WritesTheConfigAndMovesOnToFailedAtTheAclStep()
         Dim Helm = NewHelm()
         Dim Settings = {"key", "AAAA-AAAA-AAAA-AAAA-AAAA", "productcode", "HPPROD1010", "licname", "Ann", "liccompany", "Hosting Ltd",
-                        "HelmPath", Helm, "HelmDBType", "sql", "HelmDBServer", ".\Helm", "HelmDBDatabase", "helmdb", "HelmDBUsername", "sa", "HelmDBPassword", "pa55"}
+                        "HelmPath", Helm, "HelmDBType", "sql", "HelmDBServer", ".\Helm", "HelmDBDatabase", "helmdb", "HelmDBUsername", "sa", "HelmDBPassword", "sunshine22"}
         For i = 0 To Settings.Length - 1 Step 2
             InstallData.AddData(Settings(i), Settings(i + 1))
         Next
@@ -201,7 +207,27 @@ Public Class WizardTests
         Assert.Equal({"licence.key=AAAA-AAAA-AAAA-AAAA-AAAA", "licence.productcode=HPPROD1010", "licence.name=Ann", "licence.company=Hosting Ltd",
                       "paths.hex=" & Addon(), "paths.helm=" & Helm, "helmdb.type=sql", "helmdb.server=.\Helm", "helmdb.database=helmdb",
                       "helmdb.username=sa", "helmdb.password=" & Password}, Attributes)
-        Assert.NotEqual("pa55", Password)
-        Assert.Equal("pa55", Encryption.DecryptText(Password))
+        ' This password's cipher text ends with a zero byte, which is kept.
+        Assert.NotEqual("sunshine22", Password)
+        Assert.Equal("sunshine22", Encryption.DecryptText(Password))
+    End Sub
+End Class
+
+''' <summary>A feature that depends on one that no plug-in holds.</summary>
+Public Class NeedsMissingFeature
+    Inherits NorleVio.HelmTools.SharedIntergrator
+
+    Sub New()
+        AddDep("hexmissing")
+    End Sub
+
+    Public Overrides ReadOnly Property ID As String = "needsmissing"
+    Public Overrides ReadOnly Property Title As String = "Needs Missing"
+    Protected Overrides ReadOnly Property BackupPath As String = ""
+
+    Public Overrides Sub Install(ByVal CPPath As String)
+    End Sub
+
+    Public Overrides Sub Uninstall(ByVal CPPath As String)
     End Sub
 End Class

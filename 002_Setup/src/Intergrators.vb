@@ -24,6 +24,10 @@ Public Class Intergrators
                 Reflect(File)
             Next
         Next
+        key2.Close()
+        key3.Close()
+        key4.Close()
+        regKey.Close()
     End Sub
 
     Sub New(ByVal DLLFile As FileInfo)
@@ -57,7 +61,9 @@ Public Class Intergrators
         _SelectedIntergrators.Add(Sel.ID, Sel)
     End Sub
     Sub AddAll()
-        _SelectedIntergrators = _Intergrators
+        For Each Inter As Intergrator In _Intergrators.Values
+            _SelectedIntergrators.Item(Inter.ID) = Inter
+        Next
     End Sub
 
     Function CheckSelected() As Boolean
@@ -65,6 +71,10 @@ Public Class Intergrators
         Dim Inter As Intergrator
         For Each Inter In _SelectedIntergrators.Values
             For Each DepID As String In Inter.Dependancies
+                If Not _Intergrators.Contains(DepID) Then
+                    MsgBox(Inter.Title & " requires an item that is not installed: " & DepID, MsgBoxStyle.Exclamation, "Intergrator")
+                    Return False
+                End If
                 If Not _SelectedIntergrators.Contains(DepID) And Not Deps.Contains(_Intergrators.Item(DepID)) Then
                     Deps.Add(_Intergrators.Item(DepID))
                 End If
@@ -199,14 +209,8 @@ Public Class Encryption
         CS.FlushFinalBlock()
 
         encryptedData = MS.GetBuffer()
-        Dim i As Integer = encryptedData.Length - 1
-        For i = encryptedData.Length - 1 To 0 Step -1
-            If encryptedData(i) <> 0 Then
-                Exit For
-            End If
-        Next i
 
-        Return Convert.ToBase64String(encryptedData, 0, i + 1)
+        Return Convert.ToBase64String(encryptedData, 0, CInt(MS.Length))
     End Function
 
     Friend Shared Function DecryptText(ByVal InText As String) As String

@@ -405,7 +405,8 @@ Public Class RunSetup
                                    sDomainName, _
                                    lSysNameLen, _
                                    eUse)
-        NameOfSid = sName
+        ' The name ends at the terminator; the rest of the buffer is padding.
+        NameOfSid = Left(sName, InStr(sName & vbNullChar, vbNullChar) - 1)
     End Function
     Public Shared Function GetAdminGroupName() As String
         Dim lSid As Integer, lRes As Integer, p As RunSetup.SID_IDENTIFIER_AUTHORITY
