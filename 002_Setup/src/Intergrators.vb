@@ -9,24 +9,24 @@ Public Class Intergrators
 
     Sub New()
         Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE")
-        Dim key4 As Microsoft.Win32.RegistryKey = regKey.OpenSubKey("NorleVio")
-        Dim key3 As Microsoft.Win32.RegistryKey = key4.OpenSubKey("HelmTools")
-        Dim key2 As Microsoft.Win32.RegistryKey = key3.OpenSubKey("Products")
+        Dim NorleVioKey As Microsoft.Win32.RegistryKey = regKey.OpenSubKey("NorleVio")
+        Dim HelmToolsKey As Microsoft.Win32.RegistryKey = NorleVioKey.OpenSubKey("HelmTools")
+        Dim ProductsKey As Microsoft.Win32.RegistryKey = HelmToolsKey.OpenSubKey("Products")
         Dim name As String
         Dim val As String
 
-        For Each name In key2.GetValueNames
-            val = key2.GetValue(name)
-            Dim FRath As DirectoryInfo = New DirectoryInfo(val)
-            Dim Files() As FileInfo = FRath.GetFiles("pht_*.dll")
+        For Each name In ProductsKey.GetValueNames
+            val = ProductsKey.GetValue(name)
+            Dim ProductFolder As DirectoryInfo = New DirectoryInfo(val)
+            Dim Files() As FileInfo = ProductFolder.GetFiles("pht_*.dll")
             Dim File As FileInfo
             For Each File In Files
                 Reflect(File)
             Next
         Next
-        key2.Close()
-        key3.Close()
-        key4.Close()
+        ProductsKey.Close()
+        HelmToolsKey.Close()
+        NorleVioKey.Close()
         regKey.Close()
     End Sub
 
