@@ -15,7 +15,7 @@ Public Class InstallLocation
 
         Me.LastPage = LastPage
 
-        Dim MTADir As String
+        Dim HelmInstallDir As String
         ' OpenSubKey returns Nothing for a missing key, so any gap in this chain throws on the
         ' next call and the Catch supplies the default folder.
         Try
@@ -28,23 +28,23 @@ Public Class InstallLocation
             TextBox1.Text = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\NorleVio\Helm Extensions\"
         End Try
         Try
-            Dim SetupDir As Microsoft.Win32.RegistryKey
-            Dim soft1 As Microsoft.Win32.RegistryKey
-            Dim soft2 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE")
-            Dim soft3 As Microsoft.Win32.RegistryKey = soft2.OpenSubKey("WebHostAutomation")
-            soft1 = soft3.OpenSubKey("Helm")
-            SetupDir = soft1.OpenSubKey("SystemSettings")
-            MTADir = SetupDir.GetValue("InstalLocation")
+            Dim SettingsKey As Microsoft.Win32.RegistryKey
+            Dim HelmKey As Microsoft.Win32.RegistryKey
+            Dim SoftKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE")
+            Dim AutomationKey As Microsoft.Win32.RegistryKey = SoftKey.OpenSubKey("WebHostAutomation")
+            HelmKey = AutomationKey.OpenSubKey("Helm")
+            SettingsKey = HelmKey.OpenSubKey("SystemSettings")
+            HelmInstallDir = SettingsKey.GetValue("InstalLocation")
             ' If the recorded folder is gone, try the standard folder on the same drive letter,
             ' then on C:. A missing or empty value throws here and lands in the Catch.
-            If System.IO.Directory.Exists(MTADir) = False Then
-                MTADir = MTADir.Substring(0, 1) + ":\Program Files\WebHost Automation\Helm\"
-                If System.IO.Directory.Exists(MTADir) = False Then
-                    MTADir = "C:\Program Files\WebHost Automation\Helm\"
+            If System.IO.Directory.Exists(HelmInstallDir) = False Then
+                HelmInstallDir = HelmInstallDir.Substring(0, 1) + ":\Program Files\WebHost Automation\Helm\"
+                If System.IO.Directory.Exists(HelmInstallDir) = False Then
+                    HelmInstallDir = "C:\Program Files\WebHost Automation\Helm\"
                 End If
             End If
-            If System.IO.Directory.Exists(MTADir) Then
-                TextBox2.Text = EnsureSlash(MTADir)
+            If System.IO.Directory.Exists(HelmInstallDir) Then
+                TextBox2.Text = EnsureSlash(HelmInstallDir)
             Else
                 TextBox2.Text = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\WebHost Automation\Helm\"
 
