@@ -38,11 +38,11 @@ Public MustInherit Class Intergrator
         Dim tLoc As String
 		' Theme locations come without a trailing backslash, which ends the theme folder's name.
 		CPPath = EnsureSlash(CPPath)
-		Dim ApplicationID As Integer = InStr(CPPath, "interfaces\")
-		If ApplicationID > 0 Then
+		Dim InterfacesPos As Integer = InStr(CPPath, "interfaces\")
+		If InterfacesPos > 0 Then
 			' 11 is the length of "interfaces\". The folder name after it becomes a prefix of the
 			' backup path, so "C:\cp\interfaces\default\" with "a.aspx" gives "default\a.aspx".
-			tLoc = (Mid(CPPath, ApplicationID + 11, InStr(ApplicationID + 11, CPPath, "\") - (ApplicationID + 11))) & "\" & Location
+			tLoc = (Mid(CPPath, InterfacesPos + 11, InStr(InterfacesPos + 11, CPPath, "\") - (InterfacesPos + 11))) & "\" & Location
 		Else
 			tLoc = Location
 		End If

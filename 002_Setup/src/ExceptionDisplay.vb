@@ -12,11 +12,11 @@ Partial Friend Class ExceptionDisplay
         TextBox1.Text &= theException.StackTrace
     End Sub
 
-    Private Sub frmNew_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ExceptionDisplay_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.ClientSize = New System.Drawing.Size(Me.ClientSize.Width, Panel1.Top)
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bAdvanced.Click
+    Private Sub bAdvanced_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bAdvanced.Click
         If Me.ClientSize.Height = Panel1.Top Then
             Me.ClientSize = New System.Drawing.Size(Me.ClientSize.Width, Panel1.Top + Panel1.Height)
             bAdvanced.Text = "<< Info"

@@ -98,7 +98,7 @@ Partial Public Class Main
 #Region " Events "
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Initialise the setup to the welcome page
         ChangePage(New Welcome)
     End Sub
