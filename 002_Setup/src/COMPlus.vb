@@ -11,7 +11,6 @@ Module COMPlus
     ''' </summary>
     Public Function AddComPlusApplication(ByVal applicationName As String, ByVal AppDesc As String, ByVal serverName As String) As Boolean
         Dim i As Integer
-        Dim app As Object
         Dim Catalog As Object = CreateObject("COMAdmin.COMAdminCatalog")
         Catalog.Connect(serverName)
         Dim apps As Object = Catalog.GetCollection("Applications")
@@ -102,7 +101,7 @@ Module COMPlus
         Dim rolesfor As Object
         Dim usersFor As Object
         Dim role As Object
-        Dim name As Object
+        Dim member As Object
         apps.Populate()
 
         For Each app In apps
@@ -118,8 +117,8 @@ Module COMPlus
                         usersFor = rolesfor.GetCollection("UsersInRole", role.Key)
                         usersFor.Populate()
 
-                        For Each name In usersFor
-                            If memberName = name.Name.ToString Then Return False
+                        For Each member In usersFor
+                            If memberName = member.Name.ToString Then Return False
                         Next
 
                         If (usersFor.AddEnabled) Then

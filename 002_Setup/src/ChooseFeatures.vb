@@ -29,8 +29,8 @@ Partial Public Class ChooseFeatures
     Public Function GetNextPage() As System.Windows.Forms.Form Implements Setup.SetupPage.GetNextPage
         ' Clear first so features unticked since an earlier attempt do not stay selected.
         InstallData.Intergrators().ClearSelected()
-        For Each i As Intergrator In FeatureList.CheckedItems
-            InstallData.Intergrators().SetSelected(i)
+        For Each Inter As Intergrator In FeatureList.CheckedItems
+            InstallData.Intergrators().SetSelected(Inter)
         Next
 
         If InstallData.Intergrators().CheckSelected() Then
@@ -58,9 +58,8 @@ Partial Public Class ChooseFeatures
         FeatureList.Items.Clear()
 
         ' Every feature starts ticked; the list is rebuilt from InstallData on load.
-        Dim i As Intergrators = InstallData.Intergrators()
-        For Each x As Intergrator In i.GetIntergrators()
-            FeatureList.Items.Add(x, True)
+        For Each Inter As Intergrator In InstallData.Intergrators().GetIntergrators()
+            FeatureList.Items.Add(Inter, True)
         Next
     End Sub
 End Class
