@@ -202,8 +202,8 @@ Public Class Encryption
         DES.Mode = Security.Cryptography.CipherMode.CBC
 
         Dim encryptedData As Byte()
-        Dim w As System.Security.Cryptography.ICryptoTransform = DES.CreateEncryptor()
-        CS = New System.Security.Cryptography.CryptoStream(MS, w, Security.Cryptography.CryptoStreamMode.Write)
+        Dim Transform As System.Security.Cryptography.ICryptoTransform = DES.CreateEncryptor()
+        CS = New System.Security.Cryptography.CryptoStream(MS, Transform, Security.Cryptography.CryptoStreamMode.Write)
         btIn = System.Text.Encoding.ASCII.GetBytes(InText)
         CS.Write(btIn, 0, btIn.Length)
         CS.FlushFinalBlock()
@@ -228,8 +228,8 @@ Public Class Encryption
         DES.Key = System.Text.Encoding.ASCII.GetBytes(theKey)
         DES.IV = System.Text.Encoding.ASCII.GetBytes(theKey)
 
-        Dim w As System.Security.Cryptography.ICryptoTransform = DES.CreateDecryptor()
-        CS = New System.Security.Cryptography.CryptoStream(MS, w, Security.Cryptography.CryptoStreamMode.Write)
+        Dim Transform As System.Security.Cryptography.ICryptoTransform = DES.CreateDecryptor()
+        CS = New System.Security.Cryptography.CryptoStream(MS, Transform, Security.Cryptography.CryptoStreamMode.Write)
         CS.Write(btIn, 0, btIn.Length)
         CS.FlushFinalBlock()
 
