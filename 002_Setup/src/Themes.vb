@@ -25,7 +25,8 @@ Public Class Themes
             ' Replace leaves the path unchanged only when the interfaces folder text is not in it,
             ' so that case counts as outside. Both sides are lowercased, so case differences don't
             ' matter, and the chosen folder's "/" are turned into "\" as HelmDir's are.
-            If fbd.SelectedPath.ToLower.Replace("/", "\").Replace(InstLoc.HelmDir().ToLower & "control panel\interfaces\", "") = fbd.SelectedPath.ToLower.Replace("/", "\") Then
+            Dim Chosen As String = fbd.SelectedPath.ToLower.Replace("/", "\")
+            If Chosen.Replace(InstLoc.HelmDir().ToLower & "control panel\interfaces\", "") = Chosen Then
                 MsgBox("That path is not inside the helm control panel directory")
             Else
                 ListBox1.Items.Add(fbd.SelectedPath)
