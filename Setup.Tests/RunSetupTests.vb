@@ -45,12 +45,7 @@ Public Class RunSetupTests
         For Each Theme In {"blue", "default"}
             InstallData.AddLoc(New DirectoryInfo(Helm & "Control Panel\interfaces\" & Theme).FullName)
         Next
-        With InstallData.Intergrators()
-            .ClearSelected()
-            For Each Feature As NorleVio.HelmTools.Intergrator In .GetIntergrators()
-                .SetSelected(Feature)
-            Next
-        End With
+        InstallData.Intergrators().AddAll()
         Dim Lines = RunStep("Intergrate").Items.Cast(Of String).ToList()
         Assert.Equal(5, Lines.Count)
         Assert.Single(Lines, Function(l) l.StartsWith("  ... Core into "))
